@@ -1822,11 +1822,10 @@ Public Class MyPlugin
             pt1.Y = 0
         End If
 
-        ' Reduced side: the bottom's first plain end is shortened by reduc_depth and lengthened by
-        ' half the clearance.
+        ' Reduced side: the bottom's first plain end is shortened by reduc_depth, so its joints fall
+        ' where the full side has them.
         If reduc_depth <> 0 Then
             cur_ends = cur_ends - reduc_depth
-            cur_ends = cur_ends + OverLength / 2
         End If
 
         ' Side 2 mirrors side 1. The right edge stopped at Y = -start_long, and a straight cut
