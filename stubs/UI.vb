@@ -22,7 +22,7 @@ Namespace CamBam.UI
     Public Class MainWindow
         Inherits Form
 
-        Public ReadOnly View As New DrawingView
+        Private ReadOnly View As New DrawingView
         Public ReadOnly Log As New TextBox
 
         Public Sub New(ByVal ui As CamBamUI)
@@ -63,7 +63,7 @@ Namespace CamBam.UI
     Public Class DrawingView
         Inherits Control
 
-        Public Property CADFile As New CADFile
+        Public ReadOnly Property CADFile As New CADFile
         Public ReadOnly Property DrawingTree As New DrawingTree(Me)
         Private Zoom As Double = 1
         Private Left0, Bottom0 As Double
