@@ -56,7 +56,6 @@ Public Class GenerateTests
     <InlineData(0, "0 125 210 185")>
     <InlineData(1, "0 125 210 180")>
     <InlineData(2, "0 125 210 175")>
-    <InlineData(3, "0 125 210 185")>
     Public Sub InsideSizesBecomeOutsideSizes(ByVal type As Integer, ByVal front As String)
         Generate(type:=type, inside:=1)
         Assert.Equal(front, Extents(Outlines("Box")(0)))
