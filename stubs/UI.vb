@@ -88,8 +88,14 @@ Namespace CamBam.UI
                             ys.Add(point.Y)
                         Next
                     Else
-                        xs.Add(CType(entity, MText).P1.X)
-                        ys.Add(CType(entity, MText).P1.Y)
+                        ' A text's lines are drawn at its height, rightwards and downwards from P1:
+                        ' measured at 100 pixels, then scaled to that height.
+                        Dim text = CType(entity, MText)
+                        Using graphics = CreateGraphics(), font As New Font(text.Font, 100, GraphicsUnit.Pixel)
+                            Dim size = graphics.MeasureString(text.Text, font)
+                            xs.AddRange({text.P1.X, text.P1.X + size.Width * text.Height / 100})
+                            ys.AddRange({text.P1.Y, text.P1.Y - size.Height * text.Height / 100})
+                        End Using
                     End If
                 Next
             Next
