@@ -111,9 +111,8 @@ Public Class Tool_Make_Box_Creneled
     End Sub
 
     ''' <summary>
-    ''' The option list is rebuilt for each box type. Items.Clear resets the selection, so the
-    ''' option index passed on can be -1 until an item is picked. Type 0 hides the list, but its
-    ''' last index is still sent.
+    ''' The option list is rebuilt for each box type, and setting its text once the items are in
+    ''' selects the first one. Type 0 hides the list, but its last index is still sent.
     ''' </summary>
     Private Sub ComboBox_Type_Boite_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox_Type_Boite.SelectedIndexChanged
         If ComboBox_Type_Boite.SelectedIndex = 0 Then
@@ -121,20 +120,20 @@ Public Class Tool_Make_Box_Creneled
             Label_Option.Visible = False
         Else
             If ComboBox_Type_Boite.SelectedIndex = 1 Then
-                ComboBox_Option.Text = Translate("Classic front")
                 ComboBox_Option.Items.Clear()
                 ComboBox_Option.Items.Add(Translate("Classic front"))
                 ComboBox_Option.Items.Add(Translate("Reduced front"))
+                ComboBox_Option.Text = Translate("Classic front")
                 ComboBox_Option.Visible = True
                 Label_Option.Visible = True
             End If
 
             If ComboBox_Type_Boite.SelectedIndex = 2 Then
                 ComboBox_Option.Items.Clear()
-                ComboBox_Option.Text = Translate("Without cover")
                 ComboBox_Option.Items.Add(Translate("Without cover"))
                 ComboBox_Option.Items.Add(Translate("With cover"))
                 ComboBox_Option.Items.Add(Translate("Odd"))
+                ComboBox_Option.Text = Translate("Without cover")
                 ComboBox_Option.Visible = True
                 Label_Option.Visible = True
             End If
@@ -143,9 +142,9 @@ Public Class Tool_Make_Box_Creneled
             ' type.
             If ComboBox_Type_Boite.SelectedIndex = 3 Then
                 ComboBox_Option.Items.Clear()
-                ComboBox_Option.Text = "Couvercle Simple"
                 ComboBox_Option.Items.Add("Couvercle Simple")
                 ComboBox_Option.Items.Add("Couvercle Rainuré")
+                ComboBox_Option.Text = "Couvercle Simple"
                 ComboBox_Option.Visible = False
                 Label_Option.Visible = False
             End If

@@ -101,8 +101,8 @@ Public Class ToolWindowTests
     End Sub
 
     ''' <summary>
-    ''' The open box and the frame show their options; the closed box hides the list, and the
-    ''' sliding-cover box fills it but keeps it hidden.
+    ''' The open box and the frame show their options, the first one picked; the closed box hides
+    ''' the list, and the sliding-cover box fills it but keeps it hidden.
     ''' </summary>
     <Theory>
     <InlineData(0, False, "")>
@@ -116,6 +116,7 @@ Public Class ToolWindowTests
         Assert.Equal(shown, Ui(Function() list.Visible))
         Assert.Equal(shown, Ui(Function() Find(Of Label)(tool, "Label_Option").Visible))
         Assert.Equal(options, Ui(Function() String.Join("|", list.Items.Cast(Of String))))
+        Assert.Equal(options.Split("|"c)(0), Ui(Function() list.SelectedItem & ""))
         Ui(Sub() tool.Close())
     End Sub
 End Class
