@@ -19,6 +19,8 @@ Public Class MyPlugin
     Private Shared prof As Double
     Private Shared epaisseur As Double
     Private Shared space As Double
+    ' True once Box_Auto has replaced the drawing with its box, since the tool window opened.
+    Private Shared box_drawn As Boolean
     Public Shared Sub InitPlugin(ByRef ui As CamBamUI)
         ' methode utiliser par Cambam pour creer
         Dim leplug = New ToolStripMenuItem
@@ -53,6 +55,7 @@ Public Class MyPlugin
 
         'Show toolform
 
+        box_drawn = False
         f = New Tool_Make_Box_Creneled
         ' Owned by the main window, so it stays in front of it.
         ThisApplication.TopWindow.AddOwnedForm(f)
@@ -240,11 +243,15 @@ Public Class MyPlugin
         End If
 
         ' Any counted error stops here, with only the log messages shown. Otherwise the current
-        ' drawing is replaced by a new file. The unsaved-changes check is made only in
-        ' plugin_clicked, when the form opens.
+        ' drawing is replaced by a new file. Only the plug-in's own box may be replaced unsaved:
+        ' a drawing modified since the form opened is refused, as in plugin_clicked.
         If ErrorMsg = 0 Then
 
 
+            If CamBamUI.MainUI.ActiveView.CADFile.Modified = True And Not box_drawn Then
+                MsgBox(TextTranslation.Translate("Current file is not saved, save it and retry"), MsgBoxStyle.OkOnly, Nothing)
+                Exit Sub
+            End If
             'reset Modified
             CamBamUI.MainUI.ActiveView.CADFile.Modified = False
             'new file
@@ -252,6 +259,7 @@ Public Class MyPlugin
                 ThisApplication.AddLogMessage(TextTranslation.Translate("BoxAuto: error new file"))
                 Exit Sub
             End If
+            box_drawn = True
 
             CamBamUI.MainUI.ActiveView.DrawingTree.ReloadTree()
             CamBamUI.MainUI.ActiveView.RefreshView()

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Threading
 Imports BoxAutoPlugin
 Imports CamBam
@@ -43,6 +44,20 @@ Public Module Host
             Thread.Sleep(50)
         End While
     End Sub
+
+    ''' <summary>
+    ''' Begins an action on the host's thread, then closes the message box it shows and returns
+    ''' its text.
+    ''' </summary>
+    Public Function MessageShownBy(ByVal action As Action) As String
+        Window.BeginInvoke(action)
+        WaitFor(Function() Form.ActiveForm IsNot Nothing AndAlso Form.ActiveForm.Modal)
+        Dim message = Ui(Function() Form.ActiveForm)
+        ' Mono's message box keeps its text in this field.
+        Dim text = Ui(Function() CStr(message.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(message)))
+        Ui(Sub() message.Close())
+        Return text
+    End Function
 
     Public Function Drawing() As CADFile
         Return CamBamUI.MainUI.ActiveView.CADFile

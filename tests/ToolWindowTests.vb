@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports CamBam.UI
 Imports Xunit
 
@@ -37,12 +36,7 @@ Public Class ToolWindowTests
                Next
            End Sub)
         Generate()
-        Window.BeginInvoke(New Action(AddressOf ClickBoxAuto))
-        WaitFor(Function() Form.ActiveForm IsNot Nothing AndAlso Form.ActiveForm.Modal)
-        Dim message = Ui(Function() Form.ActiveForm)
-        ' Mono's message box keeps its text in this field.
-        Assert.Equal("Current file is not saved, save it and retry", Ui(Function() message.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(message)))
-        Ui(Sub() message.Close())
+        Assert.Equal("Current file is not saved, save it and retry", MessageShownBy(AddressOf ClickBoxAuto))
         Assert.Empty(Ui(Function() ToolWindows()))
     End Sub
 
@@ -74,11 +68,19 @@ Public Class ToolWindowTests
         Ui(Sub() tool.Close())
     End Sub
 
+    ''' <summary>
+    ''' A drawing edited since the tool window opened is kept until it is saved.
+    ''' </summary>
     <Fact>
     Public Sub GenerateDrawsTheBoxInTheMainView()
         Dim tool = OpenToolWindow()
+        Dim generate As Action = Sub() Find(Of Button)(tool, "Button_Valid").PerformClick()
+        Ui(Sub() Drawing.CreateLayer("Edited"))
+        Assert.Equal("Current file is not saved, save it and retry", MessageShownBy(generate))
+        Assert.True(Ui(Function() Drawing.Layers.Contains("Edited")))
+        Ui(Sub() Drawing.Modified = False) ' as a save leaves it
         Ui(Sub() Find(Of NumericUpDown)(tool, "NumericUpDown_Largeur").Value = 180)
-        Ui(Sub() Find(Of Button)(tool, "Button_Valid").PerformClick())
+        Ui(generate)
         Assert.Equal("0 0 180 100", Extents(Outlines("Box")(2)))
         Ui(Sub() tool.Close())
     End Sub
