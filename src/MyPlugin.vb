@@ -1088,7 +1088,7 @@ Public Class MyPlugin
             pt2.X = pt3.X
             pt2.Y = StepDepth
             oneSlide.Add(pt2, 0)
-            If pt3.Y = Ysize Then
+            If Math.Abs(pt3.Y - Ysize) < 0.1 Then
                 pt3.Y = 0
                 oneSlide.Add(pt3, 0)
             End If
@@ -1569,12 +1569,14 @@ Public Class MyPlugin
                     pt1.X = Math.Min(pt1.X + cur_ends, XSize - XEnds)
                     cur_ends = 0
                 Else
-                    If (start_long <= 0 Or pt1.X < start_long + StepLength / 2) Then OverLength_Point(oneSlide, pt1.X, pt1.Y, -OverLength, start_depth, 0) '# pt1.X+StepDepth It is a normal length
+                    If (start_long <= 0 Or pt1.X < start_long) Then OverLength_Point(oneSlide, pt1.X, pt1.Y, -OverLength, start_depth, 0) '# pt1.X+StepDepth It is a normal length
                     pt1.X = Math.Min(pt1.X + StepLength, XSize - XEnds)
                 End If
 
 
-                If (start_long <= 0 Or pt1.X < start_long + StepLength / 2) Then
+                ' Side 1 keeps its corners up to the middle step's start. Corners lie half a step
+                ' either side of start_long, so the comparison does not hang on rounding.
+                If (start_long <= 0 Or pt1.X < start_long) Then
                     OverLength_Point(oneSlide, pt1.X, pt1.Y, OverLength, start_depth, 0)
                     'memo line 3 first point if start_long<0 it will not work
                     pt2.X = pt1.X
@@ -1844,7 +1846,7 @@ Public Class MyPlugin
             pt2.Y = StepDepth
             oneSlide.Add(pt2, 0)
 
-            If pt3.Y = Ysize Then
+            If Math.Abs(pt3.Y - Ysize) < 0.1 Then
                 pt3.Y = 0
                 pt3.X = pt3.X - OverLength / 2  'This line solve rounding issues, the first point start in middle not put of x, the second point is directly in middle coord 
                 OverLength_Point(oneSlide, pt3.X, pt3.Y, OverLength, start_depth, 0)

@@ -89,6 +89,15 @@ Public Class GenerateTests
 
         Generate(extra:=0.5)
         Assert.False(Ui(Function() Drawing.Layers.Contains("Boxn")))
+
+        ' The reduced front's sides keep the nominal fingers up to its height: side 1 along its
+        ' top, side 2 along its bottom.
+        Dim joint = Function(layer As String, panel As Integer, edge As String, origin As Double) String.Join(" ",
+            Fingers(Outlines(layer)(panel), edge, origin).OrderBy(Function(f) f(0)).Select(Function(f) Math.Round(f(0), 3) & "-" & Math.Round(f(1), 3)))
+        Generate(type:=1, boxOption:=1, height:=60, extra:=0.2)
+        Assert.Equal("15-25", joint("Box", 2, "top", 215))
+        Generate(type:=1, boxOption:=1, height:=80, thickness:=3.6, extra:=0.2, showUnmodified:=True)
+        Assert.Equal({"15-25 35-45", "15-25 35-45"}, {joint("Box", 3, "bottom", 310), joint("Boxn", 3, "bottom", 310)})
     End Sub
 
     ''' <summary>
