@@ -614,7 +614,7 @@ Public Class MyPlugin
 
         'warning : XEnds and YEnds used as length
         Dim cur_ends As Double
-        Dim reduc_depth As Short
+        Dim reduc_depth As Double
         Dim top_depth As Double
         Dim start_depth, ib_Increm_length_entier As Short
         Dim nb_pas_length As Long
@@ -1207,7 +1207,7 @@ Public Class MyPlugin
         'warning : XEnds and YEnds used as length
 
         Dim cur_ends As Double
-        Dim reduc_depth As Short
+        Dim reduc_depth As Double
         Dim top_depth As Double
         Dim start_depth As Short
         Dim nb_pas_length As Long
@@ -1337,8 +1337,8 @@ Public Class MyPlugin
         End If
 
 
-        ' reduc_depth is a Short, so the thickness is rounded to a whole number here (3.6 becomes
-        ' 4). The label was already chosen from the original in_out.
+        ' The reduced side is lowered by the thickness. The label was already chosen from the
+        ' original in_out.
         If in_out = 3 Then
             in_out = 1
             reduc_depth = StepDepth

@@ -45,6 +45,10 @@ Public Class GenerateTests
         Assert.Equal("215 207.5 410 207.5 | 215 117.5 410 117.5", Extents("Box_slide_limit_int"))
         Assert.All(Outlines("Box_limit_int").Concat(Outlines("Box_slide_limit_int")), Sub(line) Assert.False(line.Closed))
         Assert.Equal("Sliding cover", CType(Layer("Box_slide_comment").Single(), MText).Text)
+
+        ' The reduced side is lowered by the whole thickness, down to the cover's groove.
+        Generate(type:=3, thickness:=4.5)
+        Assert.Equal("280 0 325.5 100", Extents(Outlines("Box")(3)))
     End Sub
 
     ''' <summary>
