@@ -24,7 +24,7 @@ Public Class MyPlugin
     Public Shared Sub InitPlugin(ByRef ui As CamBamUI)
         ' methode utiliser par Cambam pour creer
         Dim leplug = New ToolStripMenuItem
-        leplug.Text = "Box Auto"       'modif 8
+        leplug.Text = "Box Auto"
         Dim mnuPlugins As New System.Windows.Forms.ToolStripMenuItem
         mnuPlugins.Text = leplug.Text
         mnuPlugins.ShortcutKeyDisplayString = leplug.ShortcutKeyDisplayString
@@ -461,7 +461,7 @@ Public Class MyPlugin
         nb_pts_avant_reduc = 0
         Dim ib_Increm_length_current As Short = 1
         'add text = depth
-        pt1.Y = Ysize / 2 'modif 14
+        pt1.Y = Ysize / 2
         pt1.X = XSize / 2
         oneTexte.P1 = pt1
 
@@ -862,7 +862,6 @@ Public Class MyPlugin
                 End If
             End If
         End If
-        '15.06.11
         If type_boite = 2 And (in_out = 7) Then
             ib_Increm_length_current = 0
             pt1.Y = Ysize
@@ -918,7 +917,6 @@ Public Class MyPlugin
             pt1.Y = Ysize - StepDepth
             cur_ends = YEnds - StepDepth
         End If
-        '15.06.11
         If type_boite = 2 And (in_out = 7) Then 'addapt to newbox type
             pt1.Y = Ysize
             cur_ends = YEnds
@@ -969,7 +967,6 @@ Public Class MyPlugin
             start_depth = 1
             pt1.X = XSize
         End If
-        '15.06.11
         If type_boite = 2 And (in_out = 7) Then 'addapt to newbox type
             start_depth = 0
             pt1.X = XSize - StepDepth
@@ -1000,7 +997,7 @@ Public Class MyPlugin
             If type_boite <> 0 And in_out = 2 Then
                 cur_ends = cur_ends + StepDepth
             End If
-            While Math.Abs(pt1.Y - YEnds) > 0.1 'modif 22
+            While Math.Abs(pt1.Y - YEnds) > 0.1
 
                 If top_depth = 0 Or pt1.Y < top_depth Then
                     oneSlide.Add(pt1, 0)
@@ -1074,7 +1071,6 @@ Public Class MyPlugin
             ib_Increm_length_current = 0
             pt1.Y = 0
         End If
-        '15.06.11
         If type_boite = 2 And (in_out = 7) Then
             ib_Increm_length_current = 0
             pt1.Y = 0
@@ -1155,7 +1151,7 @@ Public Class MyPlugin
         oneSlide.Transform.Translate(pt1.X, pt1.Y, pt1.Z)
         oneSlidelimit.Transform.Translate(pt1.X, pt1.Y, pt1.Z)
         If top_depth <> 0 Then
-            pt1.Y -= Ysize / 4 'modif 14
+            pt1.Y -= Ysize / 4
         End If
 
         oneTexte.Transform.Translate(pt1.X, pt1.Y, pt1.Z)
@@ -1241,7 +1237,7 @@ Public Class MyPlugin
         Dim maboiteparampers As CamBam.CAD.Layer
 
 
-        'action modif 6 only create normal box with overlenth and overdepth are defined
+        'only create normal box with overlenth and overdepth are defined
         If OverDepth <> 0 Or OverLength <> 0 Then
 
             ' Draws the same panel on the Boxn layers with no clearance or extra length, at the
@@ -1255,7 +1251,7 @@ Public Class MyPlugin
         pt3.X = 0 'reset point
 
         'add text = depth
-        pt1.Y = Ysize / 2 'modif 14
+        pt1.Y = Ysize / 2
         pt1.X = XSize / 2
 
         If Comment = True Then
@@ -1354,7 +1350,7 @@ Public Class MyPlugin
             top_depth = top_depth + StepLength / 2
         End If
 
-        'code modif 2 : indicate poursentage in and out mangeant over lenth and depth 
+        'indicate poursentage in and out mangeant over lenth and depth 
         '    if in_out= 0: will stay straight 
         '    if in_out=1: will be out for end 1 and out for end 2 (for side panel)
         '    if in_out=2: will be projection for top or bottom
@@ -1391,8 +1387,7 @@ Public Class MyPlugin
             End If
         End If
 
-        'end of change modif 2 routine changed
-        'oversize depth manage 15.03.11
+        'oversize depth manage
         StepDepth = StepDepth + OverDepth
         ' From here StepDepth includes OverDepth (thickness 5, extra 0.5 gives fingers 5.5 deep).
         ' XEnds and YEnds above were computed with the plain thickness.
@@ -1442,7 +1437,6 @@ Public Class MyPlugin
             pt1.X = 0
         End If
 
-        '15.06.11
         If type_boite = 2 And (in_out = 7) Then
             pt1.Y = 0
             cur_ends = YEnds
@@ -1508,7 +1502,6 @@ Public Class MyPlugin
             cur_ends = XEnds
         End If
 
-        'code modif 2 add 2eme condition modif 11
         If ib_Increm_length_current = 0 Then
             pt1.X = 0
             cur_ends = XEnds
@@ -1546,7 +1539,6 @@ Public Class MyPlugin
             End If
         End If
 
-        '15.03.11
         If type_boite = 2 And (in_out = 7) Then
             ib_Increm_length_current = 0
             pt1.Y = Ysize
@@ -1650,7 +1642,7 @@ Public Class MyPlugin
             If top_depth > 0 Then
                 pt1.Y = pt2.Y
                 pt1.X = StepDepth - pt2.X
-                pt1.Y = top_depth 'modif 
+                pt1.Y = top_depth
 
                 oneSlide.Add(pt1, 0)
                 pt1.Y = pt1.Y + OverDepth
@@ -1661,7 +1653,6 @@ Public Class MyPlugin
         End If
         If top_depth > 0 Then
             pt1.X = XSize - (StepDepth - pt2.X)
-            '15.06.11
             pt1.X = pt1.X + OverLength / 2
             OverLength_Point(oneSlide, pt1.X, pt1.Y, -OverLength, start_depth, 0)
             pt1.Y = Ysize
@@ -1688,7 +1679,7 @@ Public Class MyPlugin
             pt1.X = XSize - StepDepth
         End If
 
-        'code modif 2 in the case of out beam management
+        'in the case of out beam management
         If ib_Increm_length_current = 0 Then cur_ends = cur_ends - OverDepth
 
         ib_Increm_length_current = 1
@@ -1712,14 +1703,13 @@ Public Class MyPlugin
             End If
         End If
 
-        'modif 18
         If start_long < 0 Then
-            pt1.X = pt1.X - OverDepth 'modif 18
+            pt1.X = pt1.X - OverDepth
         End If
 
         If start_long > 0 Then
             pt1.X = XSize
-            pt1.X = pt1.X - OverDepth 'modif 17
+            pt1.X = pt1.X - OverDepth
         End If
 
         If ib_Increm_length_current = 0 Then
@@ -1756,7 +1746,6 @@ Public Class MyPlugin
             End While
         End If
 
-        'code modif 2 change XEND
         If in_out = 1 Then
             pt1.X = XSize - StepDepth
             cur_ends = XEnds - StepDepth
@@ -1767,7 +1756,6 @@ Public Class MyPlugin
             cur_ends = XEnds
 
         End If
-        '14.06.11
         If type_boite = 2 And (in_out = 7) Then 'addapt to newbox type
             pt1.X = XSize - StepDepth
             cur_ends = XEnds - StepDepth
@@ -1818,7 +1806,6 @@ Public Class MyPlugin
         End If
 
 
-        'code modif 2 change XEND
         If ib_Increm_length_current = 0 Then cur_ends = cur_ends - OverDepth
 
         ib_Increm_length_current = 1
@@ -1826,7 +1813,6 @@ Public Class MyPlugin
             ib_Increm_length_current = 0
             pt1.Y = 0
         End If
-        '15.03.11
         If type_boite = 2 And (in_out = 7) Then
             ib_Increm_length_current = 0
             pt1.Y = 0
@@ -1908,7 +1894,7 @@ Public Class MyPlugin
         nb_pts = oneSlide.Points.Count
         ' The tolerance is a tenth of the enlarged finger depth (0.55 for thickness 5 + extra
         ' 0.5). The point counts are logged whether or not points were removed.
-        If oneSlide.RemoveDuplicatePoints(StepDepth / 10) Then 'modif 18
+        If oneSlide.RemoveDuplicatePoints(StepDepth / 10) Then
         End If
         ThisApplication.AddLogMessage(5, "MainCreneledBox Polyline:   #Points before: " & nb_pts & "  #Points after: " & oneSlide.Points.Count _
                   & "  #Points removed: " & nb_pts - oneSlide.Points.Count)
@@ -1947,7 +1933,7 @@ Public Class MyPlugin
         ' Moves the label down into the kept lower part of a reduced front. Ysize here includes
         ' any OverDepth.
         If top_depth <> 0 Then
-            pt1.Y -= Ysize / 4 'modif 14
+            pt1.Y -= Ysize / 4
         End If
 
         oneTexte.Transform.Translate(pt1.X, pt1.Y, pt1.Z)
