@@ -25,10 +25,6 @@ Public Class MyPlugin
         ' methode utiliser par Cambam pour creer
         Dim leplug = New ToolStripMenuItem
         leplug.Text = "Box Auto"
-        Dim mnuPlugins As New System.Windows.Forms.ToolStripMenuItem
-        mnuPlugins.Text = leplug.Text
-        mnuPlugins.ShortcutKeyDisplayString = leplug.ShortcutKeyDisplayString
-        mnuPlugins.ShortcutKeys = leplug.ShortcutKeys
         ui.Menus.mnuPlugins.DropDownItems.Add(leplug)
         AddHandler leplug.Click, AddressOf plugin_clicked
 
@@ -441,7 +437,7 @@ Public Class MyPlugin
                                     ByVal Comment As Boolean, ByVal Aff As Boolean, ByVal createlayer As Boolean, ByVal FontSise As Single)
         'creer le chassis pour notre boite normale, en accordant à peu près les dimensions du couvercle
 
-        Dim nb_pts_avant_reduc, nb_pts As Short
+        Dim nb_pts As Short
         Dim pt1, pt2 As CamBam.Geom.Point3F
         Dim oneSlide As Polyline = New Polyline
         Dim oneSlidelimit As Polyline = New Polyline
@@ -457,9 +453,6 @@ Public Class MyPlugin
         pt2 = New Point3F(StepDepth, 0, 0)
 
 
-        'add infos
-        nb_pts_avant_reduc = 0
-        Dim ib_Increm_length_current As Short = 1
         'add text = depth
         pt1.Y = Ysize / 2
         pt1.X = XSize / 2
@@ -616,7 +609,7 @@ Public Class MyPlugin
         Dim cur_ends As Double
         Dim reduc_depth As Double
         Dim top_depth As Double
-        Dim start_depth, ib_Increm_length_entier As Short
+        Dim start_depth As Short
         Dim nb_pas_length As Long
         Dim nb_pas_depth As Long
         Dim nb_pts As Short
@@ -639,7 +632,6 @@ Public Class MyPlugin
 
         reduc_depth = 0
         top_depth = 0
-        ib_Increm_length_entier = 0
         ' These are ByVal copies forced off, so the label branches below never run in this method.
         Comment = False
         Aff = False
