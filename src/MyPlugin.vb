@@ -1886,8 +1886,7 @@ Public Class MyPlugin
         nb_pts = oneSlide.Points.Count
         ' The tolerance is a tenth of the enlarged finger depth (0.55 for thickness 5 + extra
         ' 0.5). The point counts are logged whether or not points were removed.
-        If oneSlide.RemoveDuplicatePoints(StepDepth / 10) Then
-        End If
+        oneSlide.RemoveDuplicatePoints(StepDepth / 10)
         ThisApplication.AddLogMessage(5, "MainCreneledBox Polyline:   #Points before: " & nb_pts & "  #Points after: " & oneSlide.Points.Count _
                   & "  #Points removed: " & nb_pts - oneSlide.Points.Count)
 
