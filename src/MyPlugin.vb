@@ -67,7 +67,7 @@ Public Class MyPlugin
     ''' </summary>
     Public Shared Sub Box_Auto(ByVal Hauteur As Single, ByVal Largeur As Single, ByVal Profondeur As Single, ByVal epaisseur As Single, ByVal larg_Tenon As Single, ByVal S_Tenon As Single, _
     ByVal Jeu_Tenon As Single, ByVal type_boite As Single, ByVal interieur As Single, ByVal space As Single, ByVal Box_option As Single, _
-    ByVal Comment As Boolean, ByVal Aff As Boolean, ByVal FontSise As Single)
+    ByVal Comment As Boolean, ByVal Aff As Boolean, ByVal FontSize As Single)
         'variables entieres internes
         Dim XOffset, YOffset As Double
         Dim H_back As Double
@@ -270,9 +270,9 @@ Public Class MyPlugin
             If type_boite = 2 And (Box_option = 2) Then
                 ' This first panel is the only call with createlayer True, so it must run before
                 ' every other panel.
-                MainCrenelatedBox(XOffset, YOffset, larg, haut, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 7, type_boite, Comment, Aff, True, FontSise)
+                MainCrenelatedBox(XOffset, YOffset, larg, haut, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 7, type_boite, Comment, Aff, True, FontSize)
             Else
-                MainCrenelatedBox(XOffset, YOffset, larg, haut, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 2, type_boite, Comment, Aff, True, FontSise)
+                MainCrenelatedBox(XOffset, YOffset, larg, haut, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 2, type_boite, Comment, Aff, True, FontSize)
             End If
 
             If Comment = True Then
@@ -280,7 +280,7 @@ Public Class MyPlugin
                 pt1.Y = 100
                 mtxt1.P1 = pt1
 
-                mtxt1.Height = FontSise
+                mtxt1.Height = FontSize
                 mtxt1.Font = CamBamConfig.Defaults.DefaultFontFamily
                 mtxt1.Text = String.Format(TextTranslation.Translate("Box Auto Plugin") & vbCrLf & vbCrLf)
 
@@ -340,7 +340,7 @@ Public Class MyPlugin
                     XOffset = 0
                     YOffset = prof + space
                     YOffset = YOffset + haut + space
-                    MainCrenelatedBox(XOffset, YOffset, larg, haut, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 2, type_boite, Comment, Aff, False, FontSise)
+                    MainCrenelatedBox(XOffset, YOffset, larg, haut, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 2, type_boite, Comment, Aff, False, FontSize)
                 End If
                 If type_boite = 1 Then
                     If Box_option = 1 Then 'or box option = fermé devant
@@ -348,7 +348,7 @@ Public Class MyPlugin
 
                         YOffset = prof + space
                         YOffset = YOffset + haut + space
-                        MainCrenelatedBox(XOffset, YOffset, larg, haut, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 6, type_boite, Comment, Aff, False, FontSise)
+                        MainCrenelatedBox(XOffset, YOffset, larg, haut, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 6, type_boite, Comment, Aff, False, FontSize)
                     End If
                 End If
 
@@ -358,11 +358,11 @@ Public Class MyPlugin
                     XOffset = larg + space
                     YOffset = 0
                     If type_boite = 1 And (Box_option = 1) Then
-                        MainCrenelatedBox(XOffset, YOffset, haut, prof, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 4, type_boite, Comment, Aff, False, FontSise)
+                        MainCrenelatedBox(XOffset, YOffset, haut, prof, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 4, type_boite, Comment, Aff, False, FontSize)
                     Else
 
 
-                        MainCrenelatedBox(XOffset, YOffset, haut, prof, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 1, type_boite, Comment, Aff, False, FontSise)
+                        MainCrenelatedBox(XOffset, YOffset, haut, prof, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 1, type_boite, Comment, Aff, False, FontSize)
                     End If
                 Else
                     ' The frame with cover leaves the origin free for the top drawn by
@@ -374,14 +374,14 @@ Public Class MyPlugin
                     End If
 
                     YOffset = 0
-                    MainCrenelatedBox(XOffset, YOffset, haut, prof, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 1, type_boite, Comment, Aff, False, FontSise)
+                    MainCrenelatedBox(XOffset, YOffset, haut, prof, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 1, type_boite, Comment, Aff, False, FontSize)
                 End If
 
                 If type_boite = 3 Then
                     XOffset = larg + space
                     XOffset = XOffset + haut + space
                     YOffset = 0
-                    MainCrenelatedBox(XOffset, YOffset, haut, prof, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 3, type_boite, Comment, Aff, False, FontSise)
+                    MainCrenelatedBox(XOffset, YOffset, haut, prof, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 3, type_boite, Comment, Aff, False, FontSize)
                 End If
                 If type_boite = 1 Then
                     If Box_option = 1 Then
@@ -390,7 +390,7 @@ Public Class MyPlugin
                         XOffset = XOffset + haut + space
                         YOffset = 0
 
-                        MainCrenelatedBox(XOffset, YOffset, haut, prof, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 5, type_boite, Comment, Aff, False, FontSise)
+                        MainCrenelatedBox(XOffset, YOffset, haut, prof, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 5, type_boite, Comment, Aff, False, FontSize)
                     End If
                 End If
 
@@ -400,7 +400,7 @@ Public Class MyPlugin
                     XOffset = 0
                     YOffset = 0
 
-                    MainCrenelatedBox(XOffset, YOffset, larg, prof, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 0, type_boite, Comment, Aff, False, FontSise)
+                    MainCrenelatedBox(XOffset, YOffset, larg, prof, larg_Tenon, Jeu_Tenon, epaisseur, S_Tenon, 0, type_boite, Comment, Aff, False, FontSize)
 
                     If type_boite = 3 Then 'genere le couvercle coulissant
 
@@ -408,7 +408,7 @@ Public Class MyPlugin
                         YOffset = prof + space
                         ' The cover is one thickness smaller in each direction (110 x 70 with
                         ' thickness 5 gives 105 x 65). It goes beside the front.
-                        MainSoftBox(XOffset, YOffset, larg - epaisseur, prof - epaisseur, larg_Tenon, epaisseur, type_boite, Comment, Aff, True, FontSise)
+                        MainSoftBox(XOffset, YOffset, larg - epaisseur, prof - epaisseur, larg_Tenon, epaisseur, type_boite, Comment, Aff, True, FontSize)
                     End If
                 End If
 
@@ -416,7 +416,7 @@ Public Class MyPlugin
                     XOffset = 0
                     YOffset = 0
 
-                    MainSoftBox(XOffset, YOffset, larg, prof, larg_Tenon, epaisseur, type_boite, Comment, Aff, True, FontSise)
+                    MainSoftBox(XOffset, YOffset, larg, prof, larg_Tenon, epaisseur, type_boite, Comment, Aff, True, FontSize)
                 End If
 
             End If
@@ -434,7 +434,7 @@ Public Class MyPlugin
     ''' cover for type 3 or the frame top for type 2.
     ''' </summary>
     Public Shared Sub MainSoftBox(ByVal XOffset As Single, ByVal YOffset As Single, ByVal XSize As Single, ByVal Ysize As Single, ByVal StepLength As Single, ByVal StepDepth As Single, ByVal type_boite As Single, _
-                                    ByVal Comment As Boolean, ByVal Aff As Boolean, ByVal createlayer As Boolean, ByVal FontSise As Single)
+                                    ByVal Comment As Boolean, ByVal Aff As Boolean, ByVal createlayer As Boolean, ByVal FontSize As Single)
         'creer le chassis pour notre boite normale, en accordant à peu près les dimensions du couvercle
 
         Dim nb_pts As Short
@@ -458,7 +458,7 @@ Public Class MyPlugin
         pt1.X = XSize / 2
         oneTexte.P1 = pt1
 
-        oneTexte.Height = FontSise
+        oneTexte.Height = FontSize
         oneTexte.Font = CamBamConfig.Defaults.DefaultFontFamily
 
         'add short explanation
@@ -603,7 +603,7 @@ Public Class MyPlugin
     ''' </summary>
     Public Shared Sub MainCrenelatedBoxNorm(ByVal XOffset As Single, ByVal YOffset As Single, ByVal XSize As Single, ByVal Ysize As Single, ByVal StepLength As Single, ByVal OverLength As Single, ByVal _
            StepDepth As Single, ByVal OverDepth As Single, ByVal in_out As Single, ByVal type_boite As Single, _
-           ByVal Comment As Boolean, ByVal Aff As Boolean, ByVal createlayer As Boolean, ByVal FontSise As Single)
+           ByVal Comment As Boolean, ByVal Aff As Boolean, ByVal createlayer As Boolean, ByVal FontSize As Single)
 
         'warning : XEnds and YEnds used as length
         Dim cur_ends As Double
@@ -651,7 +651,7 @@ Public Class MyPlugin
         If Comment = True Then
             oneTexte.P1 = pt1
 
-            oneTexte.Height = FontSise
+            oneTexte.Height = FontSize
             oneTexte.Font = CamBamConfig.Defaults.DefaultFontFamily
 
             'add short explanation
@@ -1190,7 +1190,7 @@ Public Class MyPlugin
     ''' odd frame. Box_Auto passes clearance as OverLength and extra length as OverDepth.
     ''' </summary>
     Public Shared Sub MainCrenelatedBox(ByVal XOffset As Single, ByVal YOffset As Single, ByVal XSize As Single, ByVal Ysize As Single, ByVal StepLength As Single, ByVal OverLength As Single, ByVal StepDepth As Single, ByVal OverDepth As Single, ByVal in_out As Single, ByVal type_boite As Single, _
-                                        ByVal Comment As Boolean, ByVal Aff As Boolean, ByVal createlayer As Boolean, ByVal FontSise As Single)
+                                        ByVal Comment As Boolean, ByVal Aff As Boolean, ByVal createlayer As Boolean, ByVal FontSize As Single)
 
         'warning : XEnds and YEnds used as length
 
@@ -1236,7 +1236,7 @@ Public Class MyPlugin
             ' un-shifted offset. Box_Auto passes the same Aff, clearance and extra length to every
             ' panel, so the first call creates the Boxn layers whenever later calls use them.
             If Aff = True Then
-                MainCrenelatedBoxNorm(XOffset, YOffset, XSize, Ysize, StepLength, OverLength, StepDepth, OverDepth, in_out, type_boite, Comment, Aff, createlayer, FontSise)
+                MainCrenelatedBoxNorm(XOffset, YOffset, XSize, Ysize, StepLength, OverLength, StepDepth, OverDepth, in_out, type_boite, Comment, Aff, createlayer, FontSize)
             End If
         End If
 
@@ -1249,7 +1249,7 @@ Public Class MyPlugin
         If Comment = True Then
             oneTexte.P1 = pt1
 
-            oneTexte.Height = FontSise
+            oneTexte.Height = FontSize
             oneTexte.Font = CamBamConfig.Defaults.DefaultFontFamily
 
             'add short explanation
