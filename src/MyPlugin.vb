@@ -615,8 +615,8 @@ Public Class MyPlugin
         Dim nb_pts As Short
 
         Dim pt1, pt2, pt3 As CamBam.Geom.Point3F
-        Dim oneSlide As Polyline = New Polyline
-        Dim oneSlidelimit As Polyline = New Polyline
+        Dim onebox As Polyline = New Polyline
+        Dim onebox_limit As Polyline = New Polyline
 
         Dim oneTexte As CamBam.CAD.MText = New CamBam.CAD.MText
 
@@ -775,12 +775,12 @@ Public Class MyPlugin
             pt1.X = 0
         End If
         If ib_Increm_length_current = 0 Then
-            oneSlide.Add(pt1, 0)
+            onebox.Add(pt1, 0)
         Else
             While Math.Abs(Ysize - YEnds - pt1.Y) > 0.1
 
                 If top_depth = 0 Or pt1.Y < top_depth Then
-                    oneSlide.Add(pt1, 0)
+                    onebox.Add(pt1, 0)
                 End If
 
                 If cur_ends <> 0 Then
@@ -790,7 +790,7 @@ Public Class MyPlugin
                     pt1.Y = Math.Min(pt1.Y + StepLength, Ysize - YEnds)
                 End If
                 If top_depth = 0 Or pt1.Y < top_depth Then
-                    oneSlide.Add(pt1, 0)
+                    onebox.Add(pt1, 0)
                     'controle
                     pt2.Y = pt1.Y
                     pt2.X = pt1.X
@@ -829,7 +829,7 @@ Public Class MyPlugin
         End If
 
         If top_depth = 0 Then
-            oneSlide.Add(pt1, 0)
+            onebox.Add(pt1, 0)
         End If
 
         'STEP 3
@@ -850,7 +850,7 @@ Public Class MyPlugin
                 If type_boite = 3 Then
                     pt2.X = pt1.X
                     pt2.Y = pt1.Y - StepDepth
-                    oneSlidelimit.Add(pt2, 0)
+                    onebox_limit.Add(pt2, 0)
                 End If
             End If
         End If
@@ -865,13 +865,13 @@ Public Class MyPlugin
                 pt1.X = pt2.X
             End If
             If top_depth = 0 Then
-                oneSlide.Add(pt1, 0)
+                onebox.Add(pt1, 0)
             End If
         Else
             While Math.Abs(XSize - XEnds - pt1.X) > 0.1
 
                 If start_long <= 0 Or pt1.X < start_long Then
-                    oneSlide.Add(pt1, 0)
+                    onebox.Add(pt1, 0)
                 End If
                 If cur_ends <> 0 Then
                     pt1.X = Math.Min(pt1.X + cur_ends, XSize - XEnds)
@@ -880,7 +880,7 @@ Public Class MyPlugin
                     pt1.X = Math.Min(pt1.X + StepLength, XSize - XEnds)
                 End If
                 If start_long <= 0 Or pt1.X < start_long + StepLength Then
-                    oneSlide.Add(pt1, 0)
+                    onebox.Add(pt1, 0)
                     'controle
                     pt2.X = pt1.X
                 End If
@@ -922,7 +922,7 @@ Public Class MyPlugin
             pt1.Y = Ysize
             pt1.Y = pt1.Y - StepDepth
 
-            oneSlide.Add(pt1, 0)
+            onebox.Add(pt1, 0)
             pt1.X = XSize
             pt1.Y = Ysize - start_long
         End If
@@ -932,22 +932,22 @@ Public Class MyPlugin
             If top_depth > 0 Then
                 pt1.Y = pt2.Y
                 pt1.X = StepDepth - pt2.X
-                oneSlide.Add(pt1, 0)
+                onebox.Add(pt1, 0)
                 pt1.Y = top_depth
             End If
         End If
-        oneSlide.Add(pt1, 0)
+        onebox.Add(pt1, 0)
 
         If top_depth > 0 Then
             pt1.Y = top_depth
             pt1.X = XSize - (StepDepth - pt2.X)
-            oneSlide.Add(pt1, 0)
+            onebox.Add(pt1, 0)
             pt1.Y = Ysize
         End If
         If type_boite = 3 Then
             If in_out = 2 Then
                 pt2.X = XSize
-                oneSlidelimit.Add(pt2, 0)
+                onebox_limit.Add(pt2, 0)
             End If
         End If
 
@@ -977,14 +977,14 @@ Public Class MyPlugin
                     If reduc_depth = 0 Then
                         pt2.X = pt1.X
                         pt2.Y = Ysize - StepDepth
-                        oneSlidelimit.Add(pt2, 0)
+                        onebox_limit.Add(pt2, 0)
                     End If
                 End If
             End If
         End If
 
         If ib_Increm_length_current = 0 Then
-            oneSlide.Add(pt1, 0)
+            onebox.Add(pt1, 0)
         Else
             If type_boite <> 0 And in_out = 2 Then
                 cur_ends = cur_ends + StepDepth
@@ -992,7 +992,7 @@ Public Class MyPlugin
             While Math.Abs(pt1.Y - YEnds) > 0.1
 
                 If top_depth = 0 Or pt1.Y < top_depth Then
-                    oneSlide.Add(pt1, 0)
+                    onebox.Add(pt1, 0)
                 End If
                 If cur_ends <> 0 Then
                     pt1.Y = Math.Max(pt1.Y - cur_ends, YEnds)
@@ -1001,7 +1001,7 @@ Public Class MyPlugin
                     pt1.Y = Math.Max(pt1.Y - StepLength, YEnds)
                 End If
                 If top_depth = 0 Or pt1.Y < top_depth Then
-                    oneSlide.Add(pt1, 0)
+                    onebox.Add(pt1, 0)
                     pt2.Y = pt1.Y
                 End If
                 If start_depth = 0 Then
@@ -1034,13 +1034,13 @@ Public Class MyPlugin
                 pt1.Y = -start_long
             End If
         End If
-        oneSlide.Add(pt1, 0)
+        onebox.Add(pt1, 0)
 
         If type_boite = 3 Then
             If in_out = 1 Then
                 If reduc_depth = 0 Then
                     pt2.X = XSize
-                    oneSlidelimit.Add(pt2, 0)
+                    onebox_limit.Add(pt2, 0)
                 End If
             End If
         End If
@@ -1075,20 +1075,20 @@ Public Class MyPlugin
         If start_long < 0 Then
             pt2.X = pt3.X
             pt2.Y = StepDepth
-            oneSlide.Add(pt2, 0)
+            onebox.Add(pt2, 0)
             If Math.Abs(pt3.Y - Ysize) < 0.1 Then
                 pt3.Y = 0
-                oneSlide.Add(pt3, 0)
+                onebox.Add(pt3, 0)
             End If
         End If
 
         If ib_Increm_length_current = 0 Then
-            oneSlide.Add(pt1, 0)
+            onebox.Add(pt1, 0)
         Else
             While Math.Abs(pt1.X - XEnds) > 0.1
 
                 If start_long >= 0 Or pt1.X < -start_long Then
-                    oneSlide.Add(pt1, 0)
+                    onebox.Add(pt1, 0)
                 End If
                 If cur_ends <> 0 Then
                     pt1.X = Math.Max(pt1.X - cur_ends, XEnds)
@@ -1097,7 +1097,7 @@ Public Class MyPlugin
                     pt1.X = Math.Max(pt1.X - StepLength, XEnds)
                 End If
                 If start_long >= 0 Or pt1.X < -start_long Then
-                    oneSlide.Add(pt1, 0)
+                    onebox.Add(pt1, 0)
                 End If
 
                 If start_depth = 0 Then
@@ -1120,18 +1120,18 @@ Public Class MyPlugin
             pt1.Y = 0
             pt1.X = 0
         End If
-        oneSlide.Add(pt1, 0)
+        onebox.Add(pt1, 0)
 
 
         'End of Polyline Box Normale Creation
         'Close polyline
-        oneSlide.Closed = True
+        onebox.Closed = True
 
         'One last step:rewiew to reduce numbers of points
-        nb_pts = oneSlide.Points.Count
-        If oneSlide.RemoveDuplicatePoints(StepDepth / 10) Then
-            ThisApplication.AddLogMessage(5, "MainCreneledBoxNorm Polyline:   #Points before: " & nb_pts & "  #Points after: " & oneSlide.Points.Count _
-                      & "  #Points removed: " & nb_pts - oneSlide.Points.Count)
+        nb_pts = onebox.Points.Count
+        If onebox.RemoveDuplicatePoints(StepDepth / 10) Then
+            ThisApplication.AddLogMessage(5, "MainCreneledBoxNorm Polyline:   #Points before: " & nb_pts & "  #Points after: " & onebox.Points.Count _
+                      & "  #Points removed: " & nb_pts - onebox.Points.Count)
         End If
 
         pt1.Y = 0
@@ -1140,8 +1140,8 @@ Public Class MyPlugin
         pt1.Y = pt1.Y + YOffset
         pt1.Z = 0
 
-        oneSlide.Transform.Translate(pt1.X, pt1.Y, pt1.Z)
-        oneSlidelimit.Transform.Translate(pt1.X, pt1.Y, pt1.Z)
+        onebox.Transform.Translate(pt1.X, pt1.Y, pt1.Z)
+        onebox_limit.Transform.Translate(pt1.X, pt1.Y, pt1.Z)
         If top_depth <> 0 Then
             pt1.Y -= Ysize / 4
         End If
@@ -1152,12 +1152,12 @@ Public Class MyPlugin
             maboitenormale = CamBamUI.MainUI.ActiveView.CADFile.CreateLayer("Boxn")
             maboitenormale.Color = System.Drawing.Color.FromArgb(128, 255, 128)
 
-            maboitenormale.Entities.Add(oneSlide)
+            maboitenormale.Entities.Add(onebox)
             If type_boite = 3 Then
 
                 maboitenormaleinter = CamBamUI.MainUI.ActiveView.CADFile.CreateLayer("Boxn_limit_int")
                 maboitenormaleinter.Color = System.Drawing.Color.FromArgb(255, 255, 21)
-                maboitenormaleinter.Entities.Add(oneSlidelimit)
+                maboitenormaleinter.Entities.Add(onebox_limit)
             End If
 
             If Comment = True Then
@@ -1169,10 +1169,10 @@ Public Class MyPlugin
             End If
 
         Else
-            CamBamUI.MainUI.ActiveView.CADFile.Layers("Boxn").Entities.Add(oneSlide)
+            CamBamUI.MainUI.ActiveView.CADFile.Layers("Boxn").Entities.Add(onebox)
             If type_boite = 3 Then
                 If in_out = 2 Then
-                    CamBamUI.MainUI.ActiveView.CADFile.Layers("Boxn_limit_int").Entities.Add(oneSlidelimit)
+                    CamBamUI.MainUI.ActiveView.CADFile.Layers("Boxn_limit_int").Entities.Add(onebox_limit)
                 End If
             End If
 
@@ -1203,7 +1203,7 @@ Public Class MyPlugin
         Dim nb_pts As Short
 
         Dim pt1, pt2, pt3 As CamBam.Geom.Point3F
-        Dim oneSlide As Polyline = New Polyline
+        Dim onebox As Polyline = New Polyline
         Dim onebox_limit As Polyline = New Polyline
 
         Dim oneTexte As CamBam.CAD.MText = New CamBam.CAD.MText
@@ -1446,7 +1446,7 @@ Public Class MyPlugin
         End If
 
         If ib_Increm_length_current = 0 Then
-            oneSlide.Add(pt1, 0)
+            onebox.Add(pt1, 0)
         Else
             ' The outline was enlarged by OverDepth on each side, so the first plain end is
             ' lengthened by OverDepth. After the final shift by -OverDepth, the first joint then
@@ -1458,7 +1458,7 @@ Public Class MyPlugin
             While Math.Abs(Ysize - YEnds - pt1.Y) > 0.1
 
                 If cur_ends <> 0 Then
-                    If top_depth = 0 Or pt1.Y < top_depth Then oneSlide.Add(pt1, 0)
+                    If top_depth = 0 Or pt1.Y < top_depth Then onebox.Add(pt1, 0)
                     pt1.Y = Math.Min(pt1.Y + cur_ends, Ysize - YEnds)
                     cur_ends = 0
                 Else
@@ -1466,11 +1466,11 @@ Public Class MyPlugin
                     ' current start_depth. A step drawn with start_depth 0 shrinks by OverLength
                     ' and one drawn with 1 grows by it. Finger 10, clearance 0.2 gives 9.8, then
                     ' 10.2. The first segment (cur_ends) is added with no clearance shift.
-                    If top_depth = 0 Or pt1.Y < top_depth Then OverLength_Point(oneSlide, pt1.X, pt1.Y, -OverLength, start_depth, 1)
+                    If top_depth = 0 Or pt1.Y < top_depth Then OverLength_Point(onebox, pt1.X, pt1.Y, -OverLength, start_depth, 1)
                     pt1.Y = Math.Min(pt1.Y + StepLength, Ysize - YEnds)
                 End If
                 If top_depth = 0 Or pt1.Y < top_depth Then
-                    OverLength_Point(oneSlide, pt1.X, pt1.Y, OverLength, start_depth, 1)
+                    OverLength_Point(onebox, pt1.X, pt1.Y, OverLength, start_depth, 1)
                     pt2.Y = pt1.Y
                     pt2.X = pt1.X
                 End If
@@ -1499,9 +1499,9 @@ Public Class MyPlugin
             cur_ends = XEnds
 
 
-            If top_depth = 0 Then oneSlide.Add(pt1, 0)
+            If top_depth = 0 Then onebox.Add(pt1, 0)
         Else
-            If top_depth = 0 Then OverLength_Point(oneSlide, pt1.X, pt1.Y, -OverLength, start_depth, 1)
+            If top_depth = 0 Then OverLength_Point(onebox, pt1.X, pt1.Y, -OverLength, start_depth, 1)
         End If
 
         'STEP 3
@@ -1543,17 +1543,17 @@ Public Class MyPlugin
             End If
 
 
-            If top_depth = 0 Then oneSlide.Add(pt1, 0)
+            If top_depth = 0 Then onebox.Add(pt1, 0)
         Else
             cur_ends = cur_ends + OverDepth
             While Math.Abs(XSize - XEnds - pt1.X) > 0.1
 
                 If cur_ends <> 0 Then
-                    If start_long <= 0 Or pt1.X < start_long Then oneSlide.Add(pt1, 0)
+                    If start_long <= 0 Or pt1.X < start_long Then onebox.Add(pt1, 0)
                     pt1.X = Math.Min(pt1.X + cur_ends, XSize - XEnds)
                     cur_ends = 0
                 Else
-                    If (start_long <= 0 Or pt1.X < start_long) Then OverLength_Point(oneSlide, pt1.X, pt1.Y, -OverLength, start_depth, 0) '# pt1.X+StepDepth It is a normal length
+                    If (start_long <= 0 Or pt1.X < start_long) Then OverLength_Point(onebox, pt1.X, pt1.Y, -OverLength, start_depth, 0) '# pt1.X+StepDepth It is a normal length
                     pt1.X = Math.Min(pt1.X + StepLength, XSize - XEnds)
                 End If
 
@@ -1561,7 +1561,7 @@ Public Class MyPlugin
                 ' Side 1 keeps its corners up to the middle step's start. Corners lie half a step
                 ' either side of start_long, so the comparison does not hang on rounding.
                 If (start_long <= 0 Or pt1.X < start_long) Then
-                    OverLength_Point(oneSlide, pt1.X, pt1.Y, OverLength, start_depth, 0)
+                    OverLength_Point(onebox, pt1.X, pt1.Y, OverLength, start_depth, 0)
                     'memo line 3 first point if start_long<0 it will not work
                     pt2.X = pt1.X
                     pt2.Y = pt1.Y
@@ -1611,11 +1611,11 @@ Public Class MyPlugin
             If pt1.Y = pt2.Y Then
                 pt1.Y = pt2.Y
                 pt1.Y = pt1.Y + StepDepth
-                oneSlide.Add(pt1, 0)
+                onebox.Add(pt1, 0)
                 pt1.Y = pt1.Y - StepDepth
             End If
 
-            oneSlide.Add(pt1, 0)
+            onebox.Add(pt1, 0)
 
             pt1.X = XSize
             pt1.X = pt1.X - OverDepth
@@ -1636,17 +1636,17 @@ Public Class MyPlugin
                 pt1.X = StepDepth - pt2.X
                 pt1.Y = top_depth
 
-                oneSlide.Add(pt1, 0)
+                onebox.Add(pt1, 0)
                 pt1.Y = pt1.Y + OverDepth
-                oneSlide.Add(pt1, 0)
+                onebox.Add(pt1, 0)
             End If
         Else
-            If top_depth = 0 Then OverLength_Point(oneSlide, pt1.X, pt1.Y, -OverLength, start_depth, 0)
+            If top_depth = 0 Then OverLength_Point(onebox, pt1.X, pt1.Y, -OverLength, start_depth, 0)
         End If
         If top_depth > 0 Then
             pt1.X = XSize - (StepDepth - pt2.X)
             pt1.X = pt1.X + OverLength / 2
-            OverLength_Point(oneSlide, pt1.X, pt1.Y, -OverLength, start_depth, 0)
+            OverLength_Point(onebox, pt1.X, pt1.Y, -OverLength, start_depth, 0)
             pt1.Y = Ysize
         End If
 
@@ -1705,7 +1705,7 @@ Public Class MyPlugin
         End If
 
         If ib_Increm_length_current = 0 Then
-            oneSlide.Add(pt1, 0)
+            onebox.Add(pt1, 0)
         Else
             If type_boite <> 0 And in_out = 2 Then
                 cur_ends = cur_ends + StepDepth
@@ -1715,15 +1715,15 @@ Public Class MyPlugin
             cur_ends = cur_ends + OverDepth
             While Math.Abs(pt1.Y - YEnds) > 0.1
                 If cur_ends <> 0 Then
-                    If top_depth = 0 Or pt1.Y < top_depth Then oneSlide.Add(pt1, 0)
+                    If top_depth = 0 Or pt1.Y < top_depth Then onebox.Add(pt1, 0)
                     pt1.Y = Math.Max(pt1.Y - cur_ends, YEnds)
                     cur_ends = 0
                 Else
-                    If top_depth = 0 Or pt1.Y < top_depth Then OverLength_Point(oneSlide, pt1.X, pt1.Y, -OverLength, start_depth, 1)
+                    If top_depth = 0 Or pt1.Y < top_depth Then OverLength_Point(onebox, pt1.X, pt1.Y, -OverLength, start_depth, 1)
                     pt1.Y = Math.Max(pt1.Y - StepLength, YEnds)
                 End If
                 If top_depth = 0 Or pt1.Y < top_depth Then
-                    OverLength_Point(oneSlide, pt1.X, pt1.Y, OverLength, start_depth, 1)
+                    OverLength_Point(onebox, pt1.X, pt1.Y, OverLength, start_depth, 1)
                     pt2.Y = pt1.Y
                 End If
 
@@ -1763,13 +1763,13 @@ Public Class MyPlugin
                 pt1.Y = -start_long
                 pt1.X = pt1.X - OverDepth
 
-                oneSlide.Add(pt1, 0)
+                onebox.Add(pt1, 0)
 
             End If
 
         Else
             If start_long = 0 Then
-                OverLength_Point(oneSlide, pt1.X, pt1.Y, -OverLength, start_depth, 1)
+                OverLength_Point(onebox, pt1.X, pt1.Y, -OverLength, start_depth, 1)
             End If
         End If
 
@@ -1822,33 +1822,33 @@ Public Class MyPlugin
         If start_long < 0 Then
             pt2.X = pt3.X
             pt2.Y = StepDepth
-            oneSlide.Add(pt2, 0)
+            onebox.Add(pt2, 0)
 
             If Math.Abs(pt3.Y - Ysize) < 0.1 Then
                 pt3.Y = 0
                 pt3.X = pt3.X - OverLength / 2  'This line solve rounding issues, the first point start in middle not put of x, the second point is directly in middle coord 
-                OverLength_Point(oneSlide, pt3.X, pt3.Y, OverLength, start_depth, 0)
+                OverLength_Point(onebox, pt3.X, pt3.Y, OverLength, start_depth, 0)
             End If
         End If
 
 
         If ib_Increm_length_current = 0 Then
-            oneSlide.Add(pt1, 0)
+            onebox.Add(pt1, 0)
         Else
 
             cur_ends = cur_ends + OverDepth
             While Math.Abs(pt1.X - XEnds) > 0.1
 
                 If cur_ends <> 0 Then
-                    If start_long >= 0 Or pt1.X < -start_long Then oneSlide.Add(pt1, 0)
+                    If start_long >= 0 Or pt1.X < -start_long Then onebox.Add(pt1, 0)
                     pt1.X = Math.Max(pt1.X - cur_ends, XEnds)
                     cur_ends = 0
                 Else
-                    If start_long >= 0 Or pt1.X < -start_long Then OverLength_Point(oneSlide, pt1.X, pt1.Y, OverLength, start_depth, 0)
+                    If start_long >= 0 Or pt1.X < -start_long Then OverLength_Point(onebox, pt1.X, pt1.Y, OverLength, start_depth, 0)
                     pt1.X = Math.Max(pt1.X - StepLength, XEnds)
                 End If
                 If start_long >= 0 Or pt1.X < -start_long Then
-                    OverLength_Point(oneSlide, pt1.X, pt1.Y, -OverLength, start_depth, 0)
+                    OverLength_Point(onebox, pt1.X, pt1.Y, -OverLength, start_depth, 0)
                 End If
 
                 If start_depth = 0 Then
@@ -1876,19 +1876,19 @@ Public Class MyPlugin
             pt1.Y = 0
             pt1.X = 0
         Else
-            OverLength_Point(oneSlide, pt1.X, pt1.Y, OverLength, start_depth, 0)
+            OverLength_Point(onebox, pt1.X, pt1.Y, OverLength, start_depth, 0)
         End If
 
-        oneSlide.Closed = True
+        onebox.Closed = True
 
 
         'One last step:rewiew to reduce numbers of points
-        nb_pts = oneSlide.Points.Count
+        nb_pts = onebox.Points.Count
         ' The tolerance is a tenth of the enlarged finger depth (0.55 for thickness 5 + extra
         ' 0.5). The point counts are logged whether or not points were removed.
-        oneSlide.RemoveDuplicatePoints(StepDepth / 10)
-        ThisApplication.AddLogMessage(5, "MainCreneledBox Polyline:   #Points before: " & nb_pts & "  #Points after: " & oneSlide.Points.Count _
-                  & "  #Points removed: " & nb_pts - oneSlide.Points.Count)
+        onebox.RemoveDuplicatePoints(StepDepth / 10)
+        ThisApplication.AddLogMessage(5, "MainCreneledBox Polyline:   #Points before: " & nb_pts & "  #Points after: " & onebox.Points.Count _
+                  & "  #Points removed: " & nb_pts - onebox.Points.Count)
 
         pt1.Y = 0
         pt1.X = 0
@@ -1919,7 +1919,7 @@ Public Class MyPlugin
             End If
         End If
 
-        oneSlide.Transform.Translate(pt1.X, pt1.Y, pt1.Z)
+        onebox.Transform.Translate(pt1.X, pt1.Y, pt1.Z)
 
         ' Moves the label down into the kept lower part of a reduced front. Ysize here includes
         ' any OverDepth.
@@ -1935,7 +1935,7 @@ Public Class MyPlugin
         If createlayer = True Then
             maboitenormale = CamBamUI.MainUI.ActiveView.CADFile.CreateLayer("Box")
             maboitenormale.Color = System.Drawing.Color.FromArgb(0, 255, 0)
-            maboitenormale.Entities.Add(oneSlide)
+            maboitenormale.Entities.Add(onebox)
             If type_boite = 3 Then
                 maboitenormaleinter = CamBamUI.MainUI.ActiveView.CADFile.CreateLayer("Box_limit_int")
                 maboitenormaleinter.Color = System.Drawing.Color.FromArgb(255, 255, 21)
@@ -1950,7 +1950,7 @@ Public Class MyPlugin
             End If
 
         Else
-            CamBamUI.MainUI.ActiveView.CADFile.Layers("Box").Entities.Add(oneSlide)
+            CamBamUI.MainUI.ActiveView.CADFile.Layers("Box").Entities.Add(onebox)
             If type_boite = 3 Then
                 If in_out = 2 Then
                     CamBamUI.MainUI.ActiveView.CADFile.Layers("Box_limit_int").Entities.Add(onebox_limit)
