@@ -627,8 +627,8 @@ Public Class MyPlugin
 
         start_depth = 0
         Dim XEnds, YEnds As Double
-        'init ib_Increm_length_current
-        Dim ib_Increm_length_current As Short = 1
+        'init jointed_edge
+        Dim jointed_edge As Short = 1
 
         reduc_depth = 0
         top_depth = 0
@@ -754,10 +754,10 @@ Public Class MyPlugin
             pt1.Y = StepDepth
             cur_ends = YEnds - StepDepth
         End If
-        ib_Increm_length_current = 1
+        jointed_edge = 1
 
         If type_boite = 2 And (in_out = 2) Then
-            ib_Increm_length_current = 0
+            jointed_edge = 0
             pt1.Y = 0
             cur_ends = YEnds
         End If
@@ -769,12 +769,12 @@ Public Class MyPlugin
             start_depth = 0
             pt1.X = 0
         End If
-        ib_Increm_length_current = 1
+        jointed_edge = 1
         If type_boite = 2 And (in_out = 1) Then
-            ib_Increm_length_current = 0
+            jointed_edge = 0
             pt1.X = 0
         End If
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             onebox.Add(pt1, 0)
         Else
             While Math.Abs(Ysize - YEnds - pt1.Y) > 0.1
@@ -823,7 +823,7 @@ Public Class MyPlugin
             pt1.X = pt2.X
         End If
 
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             pt1.X = 0
             cur_ends = XEnds
         End If
@@ -842,10 +842,10 @@ Public Class MyPlugin
             pt1.Y = Ysize - StepDepth
         End If
 
-        ib_Increm_length_current = 1
+        jointed_edge = 1
         If type_boite <> 0 Then
             If in_out = 2 Then
-                ib_Increm_length_current = 0
+                jointed_edge = 0
                 pt1.Y = Ysize
                 If type_boite = 3 Then
                     pt2.X = pt1.X
@@ -855,11 +855,11 @@ Public Class MyPlugin
             End If
         End If
         If type_boite = 2 And (in_out = 7) Then
-            ib_Increm_length_current = 0
+            jointed_edge = 0
             pt1.Y = Ysize
         End If
 
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             If top_depth > 0 Then
                 pt1.Y = pt2.Y
                 pt1.X = pt2.X
@@ -927,7 +927,7 @@ Public Class MyPlugin
             pt1.Y = Ysize - start_long
         End If
 
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             pt1.Y = Ysize
             If top_depth > 0 Then
                 pt1.Y = pt2.Y
@@ -964,12 +964,12 @@ Public Class MyPlugin
             pt1.X = XSize - StepDepth
         End If
 
-        ib_Increm_length_current = 1
+        jointed_edge = 1
 
         If type_boite <> 0 Then
 
             If in_out = 1 Then
-                ib_Increm_length_current = 0
+                jointed_edge = 0
                 pt1.X = XSize - reduc_depth
             End If
             If type_boite = 3 Then
@@ -983,7 +983,7 @@ Public Class MyPlugin
             End If
         End If
 
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             onebox.Add(pt1, 0)
         Else
             If type_boite <> 0 And in_out = 2 Then
@@ -1028,7 +1028,7 @@ Public Class MyPlugin
             cur_ends = XEnds - StepDepth
         End If
 
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             pt1.X = XSize - reduc_depth
             If start_long < 0 Then
                 pt1.Y = -start_long
@@ -1058,13 +1058,13 @@ Public Class MyPlugin
             End If
         End If
 
-        ib_Increm_length_current = 1
+        jointed_edge = 1
         If type_boite = 2 And (in_out = 2) Then
-            ib_Increm_length_current = 0
+            jointed_edge = 0
             pt1.Y = 0
         End If
         If type_boite = 2 And (in_out = 7) Then
-            ib_Increm_length_current = 0
+            jointed_edge = 0
             pt1.Y = 0
         End If
 
@@ -1082,7 +1082,7 @@ Public Class MyPlugin
             End If
         End If
 
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             onebox.Add(pt1, 0)
         Else
             While Math.Abs(pt1.X - XEnds) > 0.1
@@ -1116,7 +1116,7 @@ Public Class MyPlugin
             pt1.Y = StepDepth
         End If
 
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             pt1.Y = 0
             pt1.X = 0
         End If
@@ -1216,8 +1216,8 @@ Public Class MyPlugin
 
         start_depth = 0
         Dim XEnds, YEnds As Double
-        'init ib_Increm_length_current
-        Dim ib_Increm_length_current As Short = 1
+        'init jointed_edge
+        Dim jointed_edge As Short = 1
 
         reduc_depth = 0
         top_depth = 0
@@ -1409,12 +1409,12 @@ Public Class MyPlugin
             cur_ends = YEnds - StepDepth
         End If
 
-        ib_Increm_length_current = 1
+        jointed_edge = 1
 
         ' Frame front: the left edge starts at Y = 0 with the full plain end. The flag is set back
         ' to 1 just below, so this edge still gets fingers.
         If type_boite = 2 And (in_out = 2) Then
-            ib_Increm_length_current = 0
+            jointed_edge = 0
             pt1.Y = 0
             cur_ends = YEnds
         End If
@@ -1437,15 +1437,15 @@ Public Class MyPlugin
 
         ' Frame front only: this cancels the +OverDepth added before the loop, so its first joint
         ' stays at YEnds. Its outline is not shifted in Y at the end either.
-        If ib_Increm_length_current = 0 Then cur_ends = cur_ends - OverDepth
+        If jointed_edge = 0 Then cur_ends = cur_ends - OverDepth
 
-        ib_Increm_length_current = 1
+        jointed_edge = 1
         If type_boite = 2 And (in_out = 1) Then
-            ib_Increm_length_current = 0
+            jointed_edge = 0
             pt1.X = 0
         End If
 
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             onebox.Add(pt1, 0)
         Else
             ' The outline was enlarged by OverDepth on each side, so the first plain end is
@@ -1494,7 +1494,7 @@ Public Class MyPlugin
             cur_ends = XEnds
         End If
 
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             pt1.X = 0
             cur_ends = XEnds
 
@@ -1514,14 +1514,14 @@ Public Class MyPlugin
             start_depth = 1
             pt1.Y = Ysize - StepDepth
         End If
-        If ib_Increm_length_current = 0 Then cur_ends = cur_ends - OverDepth
+        If jointed_edge = 0 Then cur_ends = cur_ends - OverDepth
 
-        ib_Increm_length_current = 1
+        jointed_edge = 1
         ' Except for the closed box, a front's top edge is straight. For the sliding cover it also
         ' starts the limit line at Ysize - StepDepth.
         If type_boite <> 0 Then
             If in_out = 2 Then
-                ib_Increm_length_current = 0
+                jointed_edge = 0
                 pt1.Y = Ysize
                 If type_boite = 3 Then
                     pt2.X = pt1.X
@@ -1532,11 +1532,11 @@ Public Class MyPlugin
         End If
 
         If type_boite = 2 And (in_out = 7) Then
-            ib_Increm_length_current = 0
+            jointed_edge = 0
             pt1.Y = Ysize
         End If
 
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             If top_depth > 0 Then
                 pt1.Y = pt2.Y
                 pt1.X = pt2.X
@@ -1629,7 +1629,7 @@ Public Class MyPlugin
 
         End If
 
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             pt1.Y = Ysize
             If top_depth > 0 Then
                 pt1.Y = pt2.Y
@@ -1672,16 +1672,16 @@ Public Class MyPlugin
         End If
 
         'in the case of out beam management
-        If ib_Increm_length_current = 0 Then cur_ends = cur_ends - OverDepth
+        If jointed_edge = 0 Then cur_ends = cur_ends - OverDepth
 
-        ib_Increm_length_current = 1
+        jointed_edge = 1
 
 
         ' Except for the closed box, a side's right edge is straight. For a reduced side it is
         ' pulled in by reduc_depth.
         If type_boite <> 0 Then
             If in_out = 1 Then
-                ib_Increm_length_current = 0
+                jointed_edge = 0
                 pt1.X = XSize - reduc_depth
             End If
             If type_boite = 3 Then
@@ -1704,7 +1704,7 @@ Public Class MyPlugin
             pt1.X = pt1.X - OverDepth
         End If
 
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             onebox.Add(pt1, 0)
         Else
             If type_boite <> 0 And in_out = 2 Then
@@ -1753,7 +1753,7 @@ Public Class MyPlugin
             cur_ends = XEnds - StepDepth
 
         End If
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             pt1.X = XSize - reduc_depth
 
             If start_long > 0 Then
@@ -1798,15 +1798,15 @@ Public Class MyPlugin
         End If
 
 
-        If ib_Increm_length_current = 0 Then cur_ends = cur_ends - OverDepth
+        If jointed_edge = 0 Then cur_ends = cur_ends - OverDepth
 
-        ib_Increm_length_current = 1
+        jointed_edge = 1
         If type_boite = 2 And (in_out = 2) Then
-            ib_Increm_length_current = 0
+            jointed_edge = 0
             pt1.Y = 0
         End If
         If type_boite = 2 And (in_out = 7) Then
-            ib_Increm_length_current = 0
+            jointed_edge = 0
             pt1.Y = 0
         End If
 
@@ -1832,7 +1832,7 @@ Public Class MyPlugin
         End If
 
 
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             onebox.Add(pt1, 0)
         Else
 
@@ -1872,7 +1872,7 @@ Public Class MyPlugin
         End If
 
 
-        If ib_Increm_length_current = 0 Then
+        If jointed_edge = 0 Then
             pt1.Y = 0
             pt1.X = 0
         Else
